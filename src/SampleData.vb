@@ -406,7 +406,6 @@ Public Class SampleData
             vpnacc4.ACLType = "Extended"
             vpnacc4.UsedBy = "crypto map VPN 40"
             rule = New AccessListLine()
-            rule = New AccessListLine()
             rule.HandlePacket = "permit"
             rule.Protocol = "ip"
             rule.SourceIP = "172.16.40.0"
